@@ -252,9 +252,8 @@ Public Class frmMain
             txtStatus.AppendText("Port has been opened in " & GetRegKey(regAdd, "COMPort") & vbCrLf)
 
         Catch ex As Exception
-            ' Relies on the framework's English message text. An already open port counts as
-            ' success.
-            If ex.Message.Contains("The port is already open") Then
+            ' An already open port counts as success.
+            If BUS_Interface.SPort.IsOpen Then
             Else
                 txtStatus.SelectionColor = Color.Red
                 txtStatus.AppendText("Port can not been opened In  " & GetRegKey(regAdd, "COMPort") & vbCrLf)
@@ -574,7 +573,7 @@ Public Class frmMain
 
             Try
                 If OpenFileDialog1.FileName <> "" Then
-                    System.Diagnostics.Process.Start("notepad.exe", Fname)
+                    System.Diagnostics.Process.Start("notepad.exe", """" & Fname & """")
                 Else
                     MsgBox("Please select CSV file")
                     Exit Sub
@@ -761,7 +760,7 @@ Public Class frmMain
             txtStatus.ForeColor = Color.Black
             txtStatus.AppendText("Port has been opened in   " & GetRegKey(regAdd, "COMPort") & vbCrLf)
         Catch ex As Exception
-            If ex.Message.Contains("The port is already open") Then
+            If BUS_Interface.SPort.IsOpen Then
             Else
                 txtStatus.SelectionColor = Color.Red
                 txtStatus.AppendText("Port can not open in  " & GetRegKey(regAdd, "COMPort") & vbCrLf)
@@ -944,7 +943,7 @@ Public Class frmMain
                 txtStatus.ForeColor = Color.Black
                 txtStatus.AppendText("Port has been opened in   " & GetRegKey(regAdd, "COMPort") & vbCrLf)
             Catch ex As Exception
-                If ex.Message.Contains("The port is already open") Then
+                If BUS_Interface.SPort.IsOpen Then
                 Else
                     txtStatus.SelectionColor = Color.Red
                     txtStatus.AppendText("Port can not been opened in  " & GetRegKey(regAdd, "COMPort") & vbCrLf)

@@ -33,7 +33,7 @@ Public Class frmSettings
         Try
             SetRegKey(regAdd, "COMPort", cmbConnectUsing.SelectedItem)
             SetRegKey(regAdd, "BaudRate", cmbBitPer.SelectedItem)
-            SetRegKey(regAdd, "DataBits", cmbDatabit.SelectedItem)
+            SetRegKey(regAdd, "Databits", cmbDatabit.SelectedItem)
             SetRegKey(regAdd, "RTSENABLED", cmbRTS.SelectedItem)
             SetRegKey(regAdd, "HANDSHAKING", cmbHandshake.SelectedItem)
             ' A Boolean is saved as the string "True" or "False", which frmSettings_Load converts
@@ -119,7 +119,6 @@ Public Class frmSettings
             cmbBitPer.SelectedItem = "9600"
         End Try
         Try
-            ' Registry value names ignore case, so "Databits" reads the value saved as "DataBits".
             cmbDatabit.SelectedItem = GetRegKey(regAdd, "Databits")
             If cmbDatabit.SelectedItem = "" Then
                 cmbDatabit.SelectedIndex = 0
