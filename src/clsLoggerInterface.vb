@@ -19,7 +19,7 @@ Public Class clsLoggerInterface
     Private ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
 
     ''' <summary>Sends one command to the logger at address and returns the data of its reply.</summary>
-    Function Command(ByVal address As Integer, ByVal cmd As String) As String
+    Private Function Command(ByVal address As Integer, ByVal cmd As String) As String
         Dim tag As String = address.ToString("00")
         SPort.DiscardInBuffer()
         SPort.Write("#" & tag & cmd & vbLf)
