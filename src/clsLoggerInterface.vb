@@ -107,8 +107,8 @@ Public Class clsLoggerInterface
     End Sub
 
     ''' <summary>
-    ''' Rebuilds dataloggers from the loggers that answer on the bus, each with one sensor a
-    ''' configured channel, named through frmMain's ID tables.
+    ''' Rebuilds dataloggers from the loggers that answer on the bus, each with one sensor for
+    ''' each configured channel, named through frmMain's ID tables.
     ''' </summary>
     Sub Scan_BUS()
         dataloggers.Clear()
