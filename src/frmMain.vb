@@ -29,9 +29,8 @@ Public Class frmMain
     Public Function GetRegKey(ByVal KeyAddress As String, ByVal DataName As String) As Object
         Try
             Dim rootKy As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine
-            ' Opened with write access. A user without write rights to this HKEY_LOCAL_MACHINE key
-            ' therefore gets "" even when the value exists.
-            Dim ky As Microsoft.Win32.RegistryKey = rootKy.OpenSubKey(KeyAddress, True)
+            ' Opened for reading only, so a user without write rights still gets the values.
+            Dim ky As Microsoft.Win32.RegistryKey = rootKy.OpenSubKey(KeyAddress)
 
             GetRegKey = ky.GetValue(DataName)
             If GetRegKey Is Nothing Then GetRegKey = ""
@@ -299,7 +298,7 @@ Public Class frmMain
                 ' Order on the logger: delete all channels, then write the name, serial and
                 ' channel count, each channel line, the date-time if ticked, the interval, and
                 ' RESETLOGGER last. The early blocks each have their own Try, so a failure in one
-                ' does not stop the next.
+                ' does not stop the next; a channel line that fails stops the write.
                 BUS_Interface.deleteAllChannel(0)
                 txtStatus.AppendText("Delete All Channel's config" & vbCrLf)
             Catch ex As Exception
@@ -343,7 +342,13 @@ Public Class frmMain
                     txtStatus.Refresh()
                 Next
             Catch ex As Exception
-
+                txtStatus.SelectionColor = Color.Red
+                txtStatus.AppendText("Write Config failed: " & ex.Message & vbCrLf)
+                txtStatus.SelectionColor = txtStatus.ForeColor
+                btnRead.Enabled = True
+                btnWrite.Enabled = True
+                BUS_Interface.SPort.Close()
+                Exit Sub
             End Try
 
             Try
@@ -429,9 +434,10 @@ Public Class frmMain
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles btnreadlog.Click
-        ' Automatic saving is switched off during a manual read and set back to True at the end,
-        ' whatever it was before.
-        If GetRegKey(regAdd, "SaveLogsAuto") = True Then
+        ' Automatic saving is switched off during a manual read and back on at the end if it was
+        ' on. A missing value counts as off.
+        Dim autoSave As Boolean = GetRegKey(regAdd, "SaveLogsAuto") = "True"
+        If autoSave Then
 
             Dim res As MsgBoxResult = MsgBox("If you want to read logs manually it can destroy the automatic reading logs.Do you want to continue?", MsgBoxStyle.YesNo)
             If res = MsgBoxResult.No Then Exit Sub
@@ -521,7 +527,7 @@ Public Class frmMain
 
         btnreadlog.Enabled = True
         btnclearlogs.Enabled = True
-        SetRegKey(regAdd, "SaveLogsAuto", True)
+        If autoSave Then SetRegKey(regAdd, "SaveLogsAuto", True)
         Timer1.Enabled = True
     End Sub
 
@@ -717,7 +723,7 @@ Public Class frmMain
 
 
                 Catch ex As Exception
-
+                    txtStatus.Text = "Config file can not be saved: " & ex.Message & vbCrLf
                 End Try
 
             End If
@@ -739,6 +745,8 @@ Public Class frmMain
         OpenFileDialog1.Filter = "cfg Documents (*.cfg)|*.cfg|All Files (*.*)|*.*"
         OpenFileDialog1.FilterIndex = 0
 
+        ' Cleared first, so that a cancelled dialog leaves no earlier file name behind.
+        OpenFileDialog1.FileName = ""
         OpenFileDialog1.ShowDialog()
         Try
             If OpenFileDialog1.FileName <> "" Then
@@ -746,6 +754,10 @@ Public Class frmMain
 
             Else
                 MsgBox("Please select config file.")
+                btnRead.Enabled = True
+                btnWrite.Enabled = True
+                btnImportConfig.Enabled = True
+                btnSaveconfig.Enabled = True
                 Exit Sub
             End If
         Catch ex As Exception
@@ -792,7 +804,12 @@ Public Class frmMain
             objReader = New StreamReader(file)
 
         Catch ex As Exception
-
+            MsgBox("Config file can not be opened: " & ex.Message)
+            btnRead.Enabled = True
+            btnWrite.Enabled = True
+            btnImportConfig.Enabled = True
+            btnSaveconfig.Enabled = True
+            Exit Sub
         End Try
         thisLine = ""
         Dim TotalLongStr As String = ""
@@ -970,12 +987,18 @@ Public Class frmMain
             ' 6 below.
             l_version = Mid(l_version, 25, 4)
         Catch ex As Exception
-
+            txtStatus.SelectionColor = Color.Red
+            txtStatus.AppendText("Logger does not answer: " & ex.Message & vbCrLf)
+            txtStatus.SelectionColor = txtStatus.ForeColor
+            btnRead.Enabled = True
+            btnWrite.Enabled = True
+            Exit Sub
         End Try
 
         ' From version 6 on, the logger reports whether a config exists. "0" or an empty reply
-        ' stops the read before any field is overwritten.
-        If l_version >= 6 Then
+        ' stops the read before any field is overwritten. A shorter reply gives no version, read
+        ' as 0.
+        If Val(l_version) >= 6 Then
 
             Dim cnf_ex As String = BUS_Interface.CFGEXIST(0)
 
@@ -989,7 +1012,7 @@ Public Class frmMain
                 If cnf_ex = "1" Then
                 Else
 
-                    BUS_Interface.CFGEXIST(0)
+                    cnf_ex = BUS_Interface.CFGEXIST(0)
 
                     If CInt(cnf_ex) = 0 Then
                         MsgBox("There is no config in datalogger, Please write your config.")
@@ -1413,9 +1436,9 @@ Public Class frmMain
 
         CheckForIllegalCrossThreadCalls = False
         lblstatus.Text = ""
-        ' Runs on every tick while SaveLogsAuto reads True. The manual log read turns it off while
-        ' that read runs.
-        If GetRegKey(regAdd, "SaveLogsAuto") = True Then
+        ' Runs on every tick while SaveLogsAuto reads True; a missing value counts as off. The
+        ' manual log read turns it off while that read runs.
+        If GetRegKey(regAdd, "SaveLogsAuto") = "True" Then
 
             Dim Titr As String = ""
             Dim LogCount As Integer

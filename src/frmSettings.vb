@@ -71,9 +71,10 @@ Public Class frmSettings
             End Select
 
         Catch ex As Exception
-
+            ' The dialog stays open, so that the user can mend the choice or cancel.
+            MsgBox("Settings can not be saved: " & ex.Message)
+            Exit Sub
         End Try
-        ' The dialog closes even when saving failed.
         Close()
     End Sub
 
@@ -170,16 +171,18 @@ Public Class frmSettings
     End Sub
 
     Public Sub SetRegKey(ByVal KeyAddress As String, ByVal DataName As String, ByVal Value As Object)
+        Dim RegKey0, RegKey1 As RegistryKey
         Try
-            Dim RegKey0, RegKey1 As RegistryKey
             RegKey0 = Registry.LocalMachine
-            ' Writing under HKEY_LOCAL_MACHINE can fail without administrator rights; every
-            ' failure is swallowed and the value is not saved.
+            ' Writing under HKEY_LOCAL_MACHINE can fail without administrator rights, and an empty
+            ' selection (Nothing) cannot be written; the failure goes on to the caller.
             RegKey1 = RegKey0.CreateSubKey(KeyAddress)
             RegKey1.SetValue(DataName, Value)
             RegKey1.Close()
             RegKey0.Close()
         Catch ex As Exception
+            If RegKey1 IsNot Nothing Then RegKey1.Close()
+            Throw
         End Try
 
 
@@ -189,7 +192,7 @@ Public Class frmSettings
         Dim REgkey1 As RegistryKey
         Try
             Regkey = Registry.LocalMachine
-            REgkey1 = Regkey.OpenSubKey(KeyAddress, True)
+            REgkey1 = Regkey.OpenSubKey(KeyAddress)
             ' Any failure, including a missing key, yields "" instead of an exception.
             GetRegKey = REgkey1.GetValue(DataName)
             If (GetRegKey Is Nothing) = True Then
@@ -206,12 +209,10 @@ Public Class frmSettings
     Public Const regAdd As String = "Software\Lordabex\AWS\Config"
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        FolderBrowserDialog1.ShowDialog()
-        pathAuto = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then pathAuto = FolderBrowserDialog1.SelectedPath
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        FolderBrowserDialog1.ShowDialog()
-        pathOnline = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then pathOnline = FolderBrowserDialog1.SelectedPath
     End Sub
 End Class

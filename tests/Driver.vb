@@ -24,6 +24,10 @@ Module Driver
         Registry.LocalMachine.CreateSubKey(frmMain.regAdd).SetValue(name, value)
     End Sub
 
+    Sub Unset(ByVal name As String)
+        Registry.LocalMachine.CreateSubKey(frmMain.regAdd).DeleteValue(name, False)
+    End Sub
+
     Function Setting(ByVal name As String) As Object
         Return Registry.LocalMachine.OpenSubKey(frmMain.regAdd).GetValue(name)
     End Function
@@ -59,6 +63,20 @@ Module Driver
         Ctl(form, "Timer1").Enabled = False
         Return form
     End Function
+
+    ''' <summary>Runs body with the main form started on a serial line where no logger answers.</summary>
+    Sub OnSilentLine(ByVal body As Action(Of frmMain))
+        Dim folder As String = TempFolder()
+        Dim line As Process = Process.Start("socat", "pty,raw,echo=0,link=" & folder & "/silent pty,raw,echo=0,link=" & folder & "/far")
+        Try
+            Do Until File.Exists(folder & "/silent") And File.Exists(folder & "/far")
+                Threading.Thread.Sleep(100)
+            Loop
+            body(Started(folder & "/silent"))
+        Finally
+            line.Kill()
+        End Try
+    End Sub
 
     ''' <summary>Turns to the Logger Config tab, which closes the port.</summary>
     Sub OnLoggerConfig(ByVal form As frmMain)
@@ -98,8 +116,9 @@ Module Driver
     End Function
 
     ''' <summary>
-    ''' Runs body while a timer answers, in turn, each dialog that opens; fails when fewer dialogs
-    ''' opened than there are answers.
+    ''' Runs body while a timer answers, in turn, each dialog that opens, after its tick, so that
+    ''' an answer may open a dialog of its own; fails when fewer dialogs opened than there are
+    ''' answers.
     ''' </summary>
     Sub Answering(ByVal body As Action, ByVal ParamArray answers() As Action(Of Form))
         Dim waiting As New Queue(Of Action(Of Form))(answers)
@@ -111,7 +130,7 @@ Module Driver
                     If dialog Is Nothing Then answered = Nothing
                     If dialog IsNot Nothing AndAlso dialog IsNot answered AndAlso waiting.Count > 0 Then
                         answered = dialog
-                        waiting.Dequeue()(dialog)
+                        dialog.BeginInvoke(waiting.Dequeue(), dialog)
                     End If
                 End Sub
             timer.Start()

@@ -64,6 +64,8 @@ Public Class LoggerTests
         Dim online As String = TempFolder()
         Setting("SaveOnlineInFie", "True")
         Setting("SaveLogspathOnline", online)
+        ' A missing SaveLogsAuto value counts as off.
+        Unset("SaveLogsAuto")
         Dim watch As Stopwatch = Stopwatch.StartNew()
         form.Timer1_Elapsed(form, EventArgs.Empty)
         Assert.InRange(watch.ElapsedMilliseconds, 0, 1500)
@@ -89,26 +91,38 @@ Public Class LoggerTests
 
     <Fact>
     Sub Poll_LoggerNotAnswering_EmptiesTheGridTurnsItRedAndGoesOn()
-        Dim folder As String = TempFolder()
-        Dim line As Process = Process.Start("socat", "pty,raw,echo=0,link=" & folder & "/silent pty,raw,echo=0,link=" & folder & "/far")
-        Try
-            Do Until File.Exists(folder & "/silent") And File.Exists(folder & "/far")
-                Threading.Thread.Sleep(100)
-            Loop
-            Dim form As frmMain = Started(folder & "/silent")
-            Dim grid As DataGridView = Ctl(form, "DGRD")
-            grid.Rows.Add("Temperature", "20.00", "Celcius(C)", Now.AddMinutes(-3).ToString("yyyy/MM/dd HH:mm:ss"))
-            Dim watch As Stopwatch = Stopwatch.StartNew()
-            form.Timer1_Elapsed(form, EventArgs.Empty)
-            Assert.InRange(watch.ElapsedMilliseconds, 0, 1500)
-            Assert.Equal(0, grid.Rows.Count)
-            Assert.Equal(Color.Red, grid.ForeColor)
-            Assert.True(Ctl(form, "Timer1").Enabled)
-            Ctl(form, "Timer1").Enabled = False
-            Assert.Throws(Of TimeoutException)(Sub() form.BUS_Interface.GetUnreadLogCount(0))
-        Finally
-            line.Kill()
-        End Try
+        OnSilentLine(
+            Sub(form)
+                Dim grid As DataGridView = Ctl(form, "DGRD")
+                grid.Rows.Add("Temperature", "20.00", "Celcius(C)", Now.AddMinutes(-3).ToString("yyyy/MM/dd HH:mm:ss"))
+                Dim watch As Stopwatch = Stopwatch.StartNew()
+                form.Timer1_Elapsed(form, EventArgs.Empty)
+                Assert.InRange(watch.ElapsedMilliseconds, 0, 1500)
+                Assert.Equal(0, grid.Rows.Count)
+                Assert.Equal(Color.Red, grid.ForeColor)
+                Assert.True(Ctl(form, "Timer1").Enabled)
+                Ctl(form, "Timer1").Enabled = False
+                Assert.Throws(Of TimeoutException)(Sub() form.BUS_Interface.GetUnreadLogCount(0))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Sub ReadAndWrite_LoggerNotAnswering_SayItFailedAndKeepTheFields()
+        OnSilentLine(
+            Sub(form)
+                OnLoggerConfig(form)
+                FillConfig(form, "Kept", "A12345", "0006")
+                Run(form, "btnRead_Click")
+                Assert.Contains("Logger does not answer", Ctl(form, "txtStatus").Text)
+                Assert.Equal("Kept", Ctl(form, "txtName").Text)
+                Assert.Equal(Rows, ChannelRows(form))
+                Assert.True(Ctl(form, "btnRead").Enabled)
+
+                Run(form, "Button2_Click")
+                Assert.Contains("Write Config failed", Ctl(form, "txtStatus").Text)
+                Assert.DoesNotContain("successfully", Ctl(form, "txtStatus").Text)
+                Assert.True(Ctl(form, "btnWrite").Enabled)
+            End Sub)
     End Sub
 
     <Fact>
@@ -148,6 +162,8 @@ Public Class LoggerTests
         Dim count As Integer = WaitForLogs(form.BUS_Interface, 2)
         Dim folder As String = TempFolder()
         Ctl(form, "FolderBrowserDialog1").SelectedPath = folder
+        ' With no SaveLogsAuto value, the read asks nothing.
+        Unset("SaveLogsAuto")
         Run(form, "Button2_Click_1")
         Answering(Sub() Run(form, "Button4_Click"), Press("OK"))
         Ctl(form, "Timer1").Enabled = False

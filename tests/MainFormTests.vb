@@ -1,4 +1,3 @@
-Imports Microsoft.Win32
 Imports System.IO
 
 ''' <summary>The main form's own jobs, its menu and its Settings and About dialogs.</summary>
@@ -6,7 +5,7 @@ Public Class MainFormTests
 
     <Fact>
     Sub Start_ReadsTheSettingsDefaultsTheProtocolOpensThePortAndPolls()
-        Registry.LocalMachine.CreateSubKey(frmMain.regAdd).DeleteValue("ProtocolID", False)
+        Unset("ProtocolID")
         Setting("Parity", "o")
         Setting("COMPort", Port)
         Dim form As frmMain = Fresh(Of frmMain)()
@@ -82,18 +81,32 @@ Public Class MainFormTests
         Assert.Equal("0006", Ctl(other, "txtLoggerversion").Text)
         Assert.Equal("10", Ctl(other, "cboInterval").SelectedItem)
         Assert.Equal(Rows, ChannelRows(other))
+
+        ' A target that another program holds open is not saved, and the status says so.
+        Run(other, "Button1_Click")
+        Using IO.File.Open(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Answering(Sub() Run(other, "btnSaveconfig_Click"), Press("Save", file), Press("OK"))
+        End Using
+        Assert.StartsWith("Config file can not be saved", Ctl(other, "txtStatus").Text)
     End Sub
 
     <Fact>
-    Sub Import_RefusesAFileWithoutTheConfigMarker()
+    Sub Import_CancelledUnreadableOrWithoutTheConfigMarker_KeepsTheFields()
         Dim form As frmMain = Started()
         OnLoggerConfig(form)
-        Ctl(form, "txtName").Text = "Kept"
+        FillConfig(form, "Kept", "A12345", "0006")
         Dim file As String = Path.Combine(TempFolder(), "other.cfg")
         IO.File.WriteAllText(file, "LOGGERNAME=Other;" & vbCrLf & "SERIALNUMBER=B00000;" & vbCrLf)
         Answering(Sub() Run(form, "btnImportConfig_Click"), Press("Open", file), Press("OK"))
+        Using IO.File.Open(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Answering(Sub() Run(form, "btnImportConfig_Click"), Press("Open", file), Press("OK"))
+        End Using
+        Answering(Sub() Run(form, "btnImportConfig_Click"), Press("Cancel"), Press("OK"))
+        Assert.Equal("", Ctl(form, "txtStatus").Text)
         Assert.Equal("Kept", Ctl(form, "txtName").Text)
+        Assert.Equal(Rows, ChannelRows(form))
         Assert.True(Ctl(form, "btnImportConfig").Enabled)
+        Assert.True(Ctl(form, "btnRead").Enabled)
     End Sub
 
     <Fact>
@@ -114,6 +127,16 @@ Public Class MainFormTests
         Assert.Equal("e", Setting("Parity"))
         Assert.Equal("True", Setting("SaveLogsAuto"))
         Assert.Equal("False", Setting("SaveOnlineInFie"))
+
+        ' With no port chosen, OK says that nothing was saved and the dialog stays open.
+        Fresh(Of frmSettings)()
+        Answering(Sub() Run(form, "SettingsToolStripMenuItem_Click"),
+                  Sub(dialog)
+                      Ctl(dialog, "cmbConnectUsing").SelectedIndex = -1
+                      Ctl(dialog, "cmbBitPer").SelectedItem = "9600"
+                      Press("OK")(dialog)
+                  End Sub, Press("OK"), Press("Cancel"))
+        Assert.Equal("19200", Setting("BaudRate"))
 
         Fresh(Of frmSettings)()
         Dim shown As New List(Of Object)
