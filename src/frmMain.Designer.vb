@@ -28,7 +28,7 @@ Partial Class frmMain
         Dim DataGridViewCellStyle13 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle14 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmMain))
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnUpdate = New System.Windows.Forms.Button()
         Me.DGWDiscription = New System.Windows.Forms.DataGridView()
         Me.clmChannelAdd = New System.Windows.Forms.DataGridViewComboBoxColumn()
         Me.clmSensorName = New System.Windows.Forms.DataGridViewComboBoxColumn()
@@ -53,7 +53,7 @@ Partial Class frmMain
         Me.btnSaveconfig = New System.Windows.Forms.Button()
         Me.TabControl1 = New System.Windows.Forms.TabControl()
         Me.TabPage2 = New System.Windows.Forms.TabPage()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.btnLogCount = New System.Windows.Forms.Button()
         Me.lblstatus = New System.Windows.Forms.Label()
         Me.btncancel = New System.Windows.Forms.Button()
         Me.btnclearlogs = New System.Windows.Forms.Button()
@@ -85,16 +85,16 @@ Partial Class frmMain
         Me.TabPage1.SuspendLayout()
         Me.SuspendLayout()
         '
-        'Button1
+        'btnUpdate
         '
-        Me.Button1.BackColor = System.Drawing.Color.Silver
-        Me.Button1.ForeColor = System.Drawing.Color.Black
-        Me.Button1.Location = New System.Drawing.Point(875, 4)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(54, 25)
-        Me.Button1.TabIndex = 134
-        Me.Button1.Text = "Update"
-        Me.Button1.UseVisualStyleBackColor = False
+        Me.btnUpdate.BackColor = System.Drawing.Color.Silver
+        Me.btnUpdate.ForeColor = System.Drawing.Color.Black
+        Me.btnUpdate.Location = New System.Drawing.Point(875, 4)
+        Me.btnUpdate.Name = "btnUpdate"
+        Me.btnUpdate.Size = New System.Drawing.Size(54, 25)
+        Me.btnUpdate.TabIndex = 134
+        Me.btnUpdate.Text = "Update"
+        Me.btnUpdate.UseVisualStyleBackColor = False
         '
         'DGWDiscription
         '
@@ -308,7 +308,7 @@ Partial Class frmMain
         'TabPage2
         '
         Me.TabPage2.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.TabPage2.Controls.Add(Me.Button2)
+        Me.TabPage2.Controls.Add(Me.btnLogCount)
         Me.TabPage2.Controls.Add(Me.lblstatus)
         Me.TabPage2.Controls.Add(Me.btncancel)
         Me.TabPage2.Controls.Add(Me.btnclearlogs)
@@ -322,17 +322,17 @@ Partial Class frmMain
         Me.TabPage2.TabIndex = 1
         Me.TabPage2.Text = "Station View "
         '
-        'Button2
+        'btnLogCount
         '
-        Me.Button2.BackColor = System.Drawing.Color.Silver
-        Me.Button2.Font = New System.Drawing.Font("Times New Roman", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button2.ForeColor = System.Drawing.Color.Black
-        Me.Button2.Location = New System.Drawing.Point(859, 378)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(70, 34)
-        Me.Button2.TabIndex = 30
-        Me.Button2.Text = "Log Count"
-        Me.Button2.UseVisualStyleBackColor = False
+        Me.btnLogCount.BackColor = System.Drawing.Color.Silver
+        Me.btnLogCount.Font = New System.Drawing.Font("Times New Roman", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnLogCount.ForeColor = System.Drawing.Color.Black
+        Me.btnLogCount.Location = New System.Drawing.Point(859, 378)
+        Me.btnLogCount.Name = "btnLogCount"
+        Me.btnLogCount.Size = New System.Drawing.Size(70, 34)
+        Me.btnLogCount.TabIndex = 30
+        Me.btnLogCount.Text = "Log Count"
+        Me.btnLogCount.UseVisualStyleBackColor = False
         '
         'lblstatus
         '
@@ -447,7 +447,7 @@ Partial Class frmMain
         Me.TabPage1.Controls.Add(Me.Label1)
         Me.TabPage1.Controls.Add(Me.btnImportConfig)
         Me.TabPage1.Controls.Add(Me.txtName)
-        Me.TabPage1.Controls.Add(Me.Button1)
+        Me.TabPage1.Controls.Add(Me.btnUpdate)
         Me.TabPage1.Controls.Add(Me.btnSaveconfig)
         Me.TabPage1.Controls.Add(Me.btnRead)
         Me.TabPage1.Controls.Add(Me.label5)
@@ -574,7 +574,7 @@ Partial Class frmMain
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnUpdate As System.Windows.Forms.Button
     Friend WithEvents DGWDiscription As System.Windows.Forms.DataGridView
     Private WithEvents txtdatetime As System.Windows.Forms.TextBox
     Private WithEvents Label11 As System.Windows.Forms.Label
@@ -621,7 +621,7 @@ Partial Class frmMain
     Friend WithEvents CheckBoxDatetime As System.Windows.Forms.CheckBox
     Friend WithEvents lblstatus As System.Windows.Forms.Label
     Friend WithEvents FolderBrowserDialog2 As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btnLogCount As System.Windows.Forms.Button
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
 
 End Class

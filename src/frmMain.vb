@@ -145,7 +145,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub btnUpdate_Click(sender As Object, e As EventArgs) Handles btnUpdate.Click
         ' Uses the same "yyyy/MM/dd HH:mm:ss" format as the grid. A write with the date-time
         ' ticked refuses a time older than one minute, so this must be pressed shortly before
         ' writing.
@@ -153,7 +153,7 @@ Public Class frmMain
 
     End Sub
 
-    Public Sub Timer1_Elapsed(sender As Object, e As EventArgs) Handles Timer1.Tick
+    Public Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' The timer is disabled first, so DoEvents calls inside the cycle cannot start a second
         ' cycle. SaveLogAuto turns it back on at the end, so every path must either reach it or
         ' re-enable the timer, as the " does not exist" branch does.
@@ -207,7 +207,7 @@ Public Class frmMain
         Next
         Return Nothing
     End Function
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btnWrite.Click
+    Private Sub btnWrite_Click(sender As Object, e As EventArgs) Handles btnWrite.Click
         Timer1.Enabled = False
 
         txtStatus.Text = ""
@@ -433,7 +433,7 @@ Public Class frmMain
         End Try
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles btnreadlog.Click
+    Private Sub btnreadlog_Click(sender As Object, e As EventArgs) Handles btnreadlog.Click
         ' Automatic saving is switched off during a manual read and back on at the end if it was
         ' on. A missing value counts as off.
         Dim autoSave As Boolean = GetRegKey(regAdd, "SaveLogsAuto") = "True"
@@ -1300,7 +1300,7 @@ Public Class frmMain
         End Select
     End Function
     Dim IsCanceled As Boolean = False
-    Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles btncancel.Click
+    Private Sub btncancel_Click(sender As Object, e As EventArgs) Handles btncancel.Click
         IsCanceled = True
     End Sub
 
@@ -1523,7 +1523,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub Button2_Click_2(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub btnLogCount_Click(sender As Object, e As EventArgs) Handles btnLogCount.Click
         CheckForIllegalCrossThreadCalls = False
         btnreadlog.Enabled = False
         btnclearlogs.Enabled = False

@@ -11,9 +11,9 @@ Public Class LoggerTests
         FillConfig(form, "Station", "A12345", "")
         Ctl(form, "cboInterval").SelectedItem = "5"
         Ctl(form, "CheckBoxDatetime").Checked = True
-        Run(form, "Button1_Click")
+        Run(form, "btnUpdate_Click")
         Dim written As DateTime = CDate(Ctl(form, "txtdatetime").Text)
-        Run(form, "Button2_Click")
+        Run(form, "btnWrite_Click")
 
         Dim other As frmMain = Started()
         OnLoggerConfig(other)
@@ -52,7 +52,7 @@ Public Class LoggerTests
         Configure(form.BUS_Interface)
         OnLoggerConfig(form)
         FillConfig(form, "Other", "B00000", "0005")
-        Answering(Sub() Run(form, "Button2_Click"), Press("OK"))
+        Answering(Sub() Run(form, "btnWrite_Click"), Press("OK"))
         form.BUS_Interface.SPort.Open()
         Assert.StartsWith("Station", form.BUS_Interface.ReadInfo(0))
     End Sub
@@ -67,7 +67,7 @@ Public Class LoggerTests
         ' A missing SaveLogsAuto value counts as off.
         Unset("SaveLogsAuto")
         Dim watch As Stopwatch = Stopwatch.StartNew()
-        form.Timer1_Elapsed(form, EventArgs.Empty)
+        form.Timer1_Tick(form, EventArgs.Empty)
         Assert.InRange(watch.ElapsedMilliseconds, 0, 1500)
 
         Dim grid As DataGridView = Ctl(form, "DGRD")
@@ -96,7 +96,7 @@ Public Class LoggerTests
                 Dim grid As DataGridView = Ctl(form, "DGRD")
                 grid.Rows.Add("Temperature", "20.00", "Celcius(C)", Now.AddMinutes(-3).ToString("yyyy/MM/dd HH:mm:ss"))
                 Dim watch As Stopwatch = Stopwatch.StartNew()
-                form.Timer1_Elapsed(form, EventArgs.Empty)
+                form.Timer1_Tick(form, EventArgs.Empty)
                 Assert.InRange(watch.ElapsedMilliseconds, 0, 1500)
                 Assert.Equal(0, grid.Rows.Count)
                 Assert.Equal(Color.Red, grid.ForeColor)
@@ -118,7 +118,7 @@ Public Class LoggerTests
                 Assert.Equal(Rows, ChannelRows(form))
                 Assert.True(Ctl(form, "btnRead").Enabled)
 
-                Run(form, "Button2_Click")
+                Run(form, "btnWrite_Click")
                 Assert.Contains("Write Config failed", Ctl(form, "txtStatus").Text)
                 Assert.DoesNotContain("successfully", Ctl(form, "txtStatus").Text)
                 Assert.True(Ctl(form, "btnWrite").Enabled)
@@ -130,7 +130,7 @@ Public Class LoggerTests
         Dim form As frmMain = Started()
         Configure(form.BUS_Interface)
         Dim count As Integer = WaitForLogs(form.BUS_Interface, 2)
-        Run(form, "Button2_Click_2")
+        Run(form, "btnLogCount_Click")
         Assert.Equal("There is " & count & " unread log(s)." & vbCrLf, Ctl(form, "txtReadlogStatus").Text)
     End Sub
 
@@ -142,7 +142,7 @@ Public Class LoggerTests
         Dim count As Integer = WaitForLogs(form.BUS_Interface, 3)
         Dim folder As String = TempFolder()
         Ctl(form, "FolderBrowserDialog1").SelectedPath = folder
-        Answering(Sub() Run(form, "Button4_Click"), Press("Yes"), Press("OK"))
+        Answering(Sub() Run(form, "btnreadlog_Click"), Press("Yes"), Press("OK"))
         Ctl(form, "Timer1").Enabled = False
 
         Dim lines() As String = File.ReadAllLines(Directory.GetFiles(folder, "LordabexLogger*.csv").Single())
@@ -164,8 +164,8 @@ Public Class LoggerTests
         Ctl(form, "FolderBrowserDialog1").SelectedPath = folder
         ' With no SaveLogsAuto value, the read asks nothing.
         Unset("SaveLogsAuto")
-        Run(form, "Button2_Click_1")
-        Answering(Sub() Run(form, "Button4_Click"), Press("OK"))
+        Run(form, "btncancel_Click")
+        Answering(Sub() Run(form, "btnreadlog_Click"), Press("OK"))
         Ctl(form, "Timer1").Enabled = False
 
         Assert.Contains("0 AVG Log(s) has been read.", Ctl(form, "txtReadlogStatus").Text)
@@ -191,10 +191,10 @@ Public Class LoggerTests
         Setting("SaveLogsAutopath", folder)
         Configure(form.BUS_Interface)
         WaitForLogs(form.BUS_Interface, 2)
-        form.Timer1_Elapsed(form, EventArgs.Empty)
+        form.Timer1_Tick(form, EventArgs.Empty)
         form.BUS_Interface.SetInterval(0, 1)
         WaitForLogs(form.BUS_Interface, 1)
-        form.Timer1_Elapsed(form, EventArgs.Empty)
+        form.Timer1_Tick(form, EventArgs.Empty)
         Ctl(form, "Timer1").Enabled = False
 
         Dim lines() As String = File.ReadAllLines(Path.Combine(folder, "LordabexLogger" & Today.ToString("yyyyMMdd") & ".csv"))

@@ -67,7 +67,7 @@ Public Class MainFormTests
         OnLoggerConfig(form)
         FillConfig(form, "Station", "A12345", "0006")
         Ctl(form, "cboInterval").SelectedItem = "10"
-        Run(form, "Button1_Click")
+        Run(form, "btnUpdate_Click")
         Dim file As String = Path.Combine(TempFolder(), "station.cfg")
         Answering(Sub() Run(form, "btnSaveconfig_Click"), Press("Save", file))
         Assert.Contains("0C22011 0.50 2.00;", IO.File.ReadAllText(file))
@@ -83,7 +83,7 @@ Public Class MainFormTests
         Assert.Equal(Rows, ChannelRows(other))
 
         ' A target that another program holds open is not saved, and the status says so.
-        Run(other, "Button1_Click")
+        Run(other, "btnUpdate_Click")
         Using IO.File.Open(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
             Answering(Sub() Run(other, "btnSaveconfig_Click"), Press("Save", file), Press("OK"))
         End Using
