@@ -23,13 +23,13 @@ Partial Class frmSettings
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmSettings))
-        Me.Button3 = New System.Windows.Forms.Button()
+        Me.btnDefault = New System.Windows.Forms.Button()
         Me.cmbHandshake = New System.Windows.Forms.ComboBox()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.cmbRTS = New System.Windows.Forms.ComboBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.btnOK = New System.Windows.Forms.Button()
         Me.cmbParity = New System.Windows.Forms.ComboBox()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.cmbConnectUsing = New System.Windows.Forms.ComboBox()
@@ -39,23 +39,23 @@ Partial Class frmSettings
         Me.Label11 = New System.Windows.Forms.Label()
         Me.cmbDatabit = New System.Windows.Forms.ComboBox()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
-        Me.Button6 = New System.Windows.Forms.Button()
-        Me.Button4 = New System.Windows.Forms.Button()
+        Me.btnOnlinePath = New System.Windows.Forms.Button()
+        Me.btnAutoPath = New System.Windows.Forms.Button()
         Me.CheckBoxAutoSave = New System.Windows.Forms.CheckBox()
-        Me.CheckBox1 = New System.Windows.Forms.CheckBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.CheckBoxSaveOnline = New System.Windows.Forms.CheckBox()
+        Me.btnCancel = New System.Windows.Forms.Button()
         Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog()
         Me.GroupBox1.SuspendLayout()
         Me.SuspendLayout()
         '
-        'Button3
+        'btnDefault
         '
-        Me.Button3.Location = New System.Drawing.Point(12, 286)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(94, 23)
-        Me.Button3.TabIndex = 104
-        Me.Button3.Text = "Default"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.btnDefault.Location = New System.Drawing.Point(12, 286)
+        Me.btnDefault.Name = "btnDefault"
+        Me.btnDefault.Size = New System.Drawing.Size(94, 23)
+        Me.btnDefault.TabIndex = 104
+        Me.btnDefault.Text = "Default"
+        Me.btnDefault.UseVisualStyleBackColor = True
         '
         'cmbHandshake
         '
@@ -109,14 +109,14 @@ Partial Class frmSettings
         Me.Label5.TabIndex = 69
         Me.Label5.Text = "*"
         '
-        'Button2
+        'btnOK
         '
-        Me.Button2.Location = New System.Drawing.Point(129, 286)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(75, 23)
-        Me.Button2.TabIndex = 102
-        Me.Button2.Text = "OK"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btnOK.Location = New System.Drawing.Point(129, 286)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(75, 23)
+        Me.btnOK.TabIndex = 102
+        Me.btnOK.Text = "OK"
+        Me.btnOK.UseVisualStyleBackColor = True
         '
         'cmbParity
         '
@@ -201,10 +201,10 @@ Partial Class frmSettings
         'GroupBox1
         '
         Me.GroupBox1.BackColor = System.Drawing.Color.Transparent
-        Me.GroupBox1.Controls.Add(Me.Button6)
-        Me.GroupBox1.Controls.Add(Me.Button4)
+        Me.GroupBox1.Controls.Add(Me.btnOnlinePath)
+        Me.GroupBox1.Controls.Add(Me.btnAutoPath)
         Me.GroupBox1.Controls.Add(Me.CheckBoxAutoSave)
-        Me.GroupBox1.Controls.Add(Me.CheckBox1)
+        Me.GroupBox1.Controls.Add(Me.CheckBoxSaveOnline)
         Me.GroupBox1.Controls.Add(Me.cmbHandshake)
         Me.GroupBox1.Controls.Add(Me.Label1)
         Me.GroupBox1.Controls.Add(Me.cmbRTS)
@@ -226,23 +226,23 @@ Partial Class frmSettings
         Me.GroupBox1.TabStop = False
         Me.GroupBox1.Text = "Settings"
         '
-        'Button6
+        'btnOnlinePath
         '
-        Me.Button6.Location = New System.Drawing.Point(52, 194)
-        Me.Button6.Name = "Button6"
-        Me.Button6.Size = New System.Drawing.Size(42, 23)
-        Me.Button6.TabIndex = 83
-        Me.Button6.Text = "path"
-        Me.Button6.UseVisualStyleBackColor = True
+        Me.btnOnlinePath.Location = New System.Drawing.Point(52, 194)
+        Me.btnOnlinePath.Name = "btnOnlinePath"
+        Me.btnOnlinePath.Size = New System.Drawing.Size(42, 23)
+        Me.btnOnlinePath.TabIndex = 83
+        Me.btnOnlinePath.Text = "path"
+        Me.btnOnlinePath.UseVisualStyleBackColor = True
         '
-        'Button4
+        'btnAutoPath
         '
-        Me.Button4.Location = New System.Drawing.Point(52, 225)
-        Me.Button4.Name = "Button4"
-        Me.Button4.Size = New System.Drawing.Size(42, 23)
-        Me.Button4.TabIndex = 79
-        Me.Button4.Text = "path"
-        Me.Button4.UseVisualStyleBackColor = True
+        Me.btnAutoPath.Location = New System.Drawing.Point(52, 225)
+        Me.btnAutoPath.Name = "btnAutoPath"
+        Me.btnAutoPath.Size = New System.Drawing.Size(42, 23)
+        Me.btnAutoPath.TabIndex = 79
+        Me.btnAutoPath.Text = "path"
+        Me.btnAutoPath.UseVisualStyleBackColor = True
         '
         'CheckBoxAutoSave
         '
@@ -254,36 +254,36 @@ Partial Class frmSettings
         Me.CheckBoxAutoSave.Text = "Save Logs Automaticly"
         Me.CheckBoxAutoSave.UseVisualStyleBackColor = True
         '
-        'CheckBox1
+        'CheckBoxSaveOnline
         '
-        Me.CheckBox1.AutoSize = True
-        Me.CheckBox1.Checked = True
-        Me.CheckBox1.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.CheckBox1.Location = New System.Drawing.Point(99, 200)
-        Me.CheckBox1.Name = "CheckBox1"
-        Me.CheckBox1.Size = New System.Drawing.Size(141, 17)
-        Me.CheckBox1.TabIndex = 77
-        Me.CheckBox1.Text = "Save Online Value in file"
-        Me.CheckBox1.UseVisualStyleBackColor = True
+        Me.CheckBoxSaveOnline.AutoSize = True
+        Me.CheckBoxSaveOnline.Checked = True
+        Me.CheckBoxSaveOnline.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.CheckBoxSaveOnline.Location = New System.Drawing.Point(99, 200)
+        Me.CheckBoxSaveOnline.Name = "CheckBoxSaveOnline"
+        Me.CheckBoxSaveOnline.Size = New System.Drawing.Size(141, 17)
+        Me.CheckBoxSaveOnline.TabIndex = 77
+        Me.CheckBoxSaveOnline.Text = "Save Online Value in file"
+        Me.CheckBoxSaveOnline.UseVisualStyleBackColor = True
         '
-        'Button1
+        'btnCancel
         '
-        Me.Button1.Location = New System.Drawing.Point(210, 286)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 23)
-        Me.Button1.TabIndex = 101
-        Me.Button1.Text = "Cancel"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnCancel.Location = New System.Drawing.Point(210, 286)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(75, 23)
+        Me.btnCancel.TabIndex = 101
+        Me.btnCancel.Text = "Cancel"
+        Me.btnCancel.UseVisualStyleBackColor = True
         '
         'frmSettings
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(296, 315)
-        Me.Controls.Add(Me.Button3)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.btnDefault)
+        Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.GroupBox1)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnCancel)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.Name = "frmSettings"
@@ -294,13 +294,13 @@ Partial Class frmSettings
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents btnDefault As System.Windows.Forms.Button
     Friend WithEvents cmbHandshake As System.Windows.Forms.ComboBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cmbRTS As System.Windows.Forms.ComboBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents cmbParity As System.Windows.Forms.ComboBox
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents cmbConnectUsing As System.Windows.Forms.ComboBox
@@ -310,10 +310,10 @@ Partial Class frmSettings
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents cmbDatabit As System.Windows.Forms.ComboBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxSaveOnline As System.Windows.Forms.CheckBox
     Friend WithEvents CheckBoxAutoSave As System.Windows.Forms.CheckBox
     Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents Button4 As System.Windows.Forms.Button
-    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents btnAutoPath As System.Windows.Forms.Button
+    Friend WithEvents btnOnlinePath As System.Windows.Forms.Button
 End Class

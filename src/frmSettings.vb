@@ -2,11 +2,11 @@ Option Compare Text
 Imports Microsoft.Win32
 Public Class frmSettings
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Close()
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+    Private Sub btnDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDefault.Click
         Try
             cmbHandshake.SelectedItem = "NONE"
         Catch ex As Exception
@@ -29,7 +29,7 @@ Public Class frmSettings
         End Try
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
             SetRegKey(regAdd, "COMPort", cmbConnectUsing.SelectedItem)
             SetRegKey(regAdd, "BaudRate", cmbBitPer.SelectedItem)
@@ -38,7 +38,7 @@ Public Class frmSettings
             SetRegKey(regAdd, "HANDSHAKING", cmbHandshake.SelectedItem)
             ' A Boolean is saved as the string "True" or "False", which frmSettings_Load converts
             ' back.
-            SetRegKey(regAdd, "SaveOnlineInFie", CheckBox1.Checked)
+            SetRegKey(regAdd, "SaveOnlineInFie", CheckBoxSaveOnline.Checked)
             SetRegKey(regAdd, "SaveLogsAuto", CheckBoxAutoSave.Checked)
             ' An empty path leaves the stored one unchanged; both paths start empty each time the
             ' form opens, since Load does not read them.
@@ -156,7 +156,7 @@ Public Class frmSettings
 
             ' A stored "True" or "False" string converts to the check state; a missing value comes
             ' back as "", the conversion throws, and the designer default (checked) stays.
-            CheckBox1.Checked = GetRegKey(regAdd, "SaveOnlineInFie")
+            CheckBoxSaveOnline.Checked = GetRegKey(regAdd, "SaveOnlineInFie")
         Catch ex As Exception
 
         End Try
@@ -208,11 +208,11 @@ Public Class frmSettings
     Public pathOnline As String = ""
     Public Const regAdd As String = "Software\Lordabex\AWS\Config"
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+    Private Sub btnAutoPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutoPath.Click
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then pathAuto = FolderBrowserDialog1.SelectedPath
     End Sub
 
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+    Private Sub btnOnlinePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOnlinePath.Click
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then pathOnline = FolderBrowserDialog1.SelectedPath
     End Sub
 End Class

@@ -120,7 +120,7 @@ Public Class MainFormTests
                       Ctl(dialog, "cmbDatabit").SelectedItem = "7"
                       Ctl(dialog, "cmbParity").SelectedItem = "Even"
                       Ctl(dialog, "cmbRTS").SelectedItem = "False"
-                      Ctl(dialog, "CheckBox1").Checked = False
+                      Ctl(dialog, "CheckBoxSaveOnline").Checked = False
                       Ctl(dialog, "CheckBoxAutoSave").Checked = True
                       Press("OK")(dialog)
                   End Sub)
@@ -145,7 +145,7 @@ Public Class MainFormTests
                       For Each name As String In {"cmbConnectUsing", "cmbBitPer", "cmbDatabit", "cmbParity", "cmbRTS"}
                           shown.Add(Ctl(dialog, name).SelectedItem)
                       Next
-                      shown.Add(Ctl(dialog, "CheckBox1").Checked)
+                      shown.Add(Ctl(dialog, "CheckBoxSaveOnline").Checked)
                       shown.Add(Ctl(dialog, "CheckBoxAutoSave").Checked)
                       Press("Cancel")(dialog)
                   End Sub)
