@@ -95,7 +95,7 @@ Public Class frmMain
                             ' Each column is padded to 25 characters. Space throws
                             ' ArgumentException for a name longer than 25, which ends this refresh
                             ' through the outer Catch.
-                            Titr = Titr & .dataloggers(i).Sensors(j).Sensor_Name & Space(25 - .dataloggers(i).Sensors(j).Sensor_Name.ToString.Length)
+                            Titr = Titr & .dataloggers(i).Sensors(j).Sensor_Name & Space(25 - .dataloggers(i).Sensors(j).Sensor_Name.Length)
                         Next
                     Next
 
@@ -115,7 +115,7 @@ Public Class frmMain
                             DGRD.Rows(sensorCount).Cells("LastValueUpdatedDateTime").Value = Now.ToString("yyyy/MM/dd HH:mm:ss")
                             ' Same 25-character padding as the header. A value longer than 25
                             ' characters makes Space throw.
-                            Data = Data & .dataloggers(loggerCount).Sensors(sensorCount).Sensor_Value & Space(25 - .dataloggers(loggerCount).Sensors(sensorCount).Sensor_Value.ToString.Length)
+                            Data = Data & .dataloggers(loggerCount).Sensors(sensorCount).Sensor_Value & Space(25 - .dataloggers(loggerCount).Sensors(sensorCount).Sensor_Value.Length)
                         Next
                         WriteOnline((Now.ToString("yyyy/MM/dd") & Space(15) & Now.ToString("HH:mm:ss") & Space(17) & Data))
                     Next
@@ -276,9 +276,9 @@ Public Class frmMain
             Try
                 Dim t_Version As String = BUS_Interface.ReadLoggerVersion(0)
                 t_Version = Replace(t_Version, vbCrLf, "")
-                t_Version = Replace(t_Version, Chr(13), "")
+                t_Version = Replace(t_Version, vbCr, "")
                 Dim s_version As Integer = Strings.Right(t_Version, 4)
-                Dim myLoggerVersion As String = Replace(txtLoggerversion.Text, Chr(13), "")
+                Dim myLoggerVersion As String = Replace(txtLoggerversion.Text, vbCr, "")
                 myLoggerVersion = Strings.Right(myLoggerVersion, 4)
                 ' Only the last four characters of both version strings are compared. A
                 ' non-numeric value throws and is caught, and the write then goes on without this
@@ -392,10 +392,10 @@ Public Class frmMain
     Public Sub delay(ByVal ms As Long)
 
         Dim start As Long = Now.Ticks
-        ' Now.Ticks counts 100 ns units, so ms * 10^4 ticks is the wait; 5000 ms is 50,000,000
-        ' ticks. DoEvents keeps the form responsive, which also lets clicks and timer ticks run
+        ' Now.Ticks counts 100 ns units, TimeSpan.TicksPerMillisecond of them to each ms of the
+        ' wait. DoEvents keeps the form responsive, which also lets clicks and timer ticks run
         ' during the wait.
-        Do While Now.Ticks - start < (ms * 10 ^ 4)
+        Do While Now.Ticks - start < (ms * TimeSpan.TicksPerMillisecond)
             Application.DoEvents()
         Loop
 
@@ -558,7 +558,7 @@ Public Class frmMain
                 ' Write lines to file.
 
                 If log(i) <> vbNullString Then
-                    fOutput.Write(log(i).ToString & vbCrLf)
+                    fOutput.Write(log(i) & vbCrLf)
                 End If
 
             Next i
@@ -618,7 +618,7 @@ Public Class frmMain
                 ' Write lines to file.
 
                 If log(i) <> vbNullString Then
-                    fOutput.Write(log(i).ToString & vbCrLf)
+                    fOutput.Write(log(i) & vbCrLf)
 
                 End If
 
@@ -852,7 +852,7 @@ Public Class frmMain
             Dim interval() As String = Split(lines(4), "=")
             ' The value must equal one of the cboInterval items ("1", "5", "10", "20", "30", "60")
             ' to match a selection.
-            cboInterval.SelectedItem = interval(1).ToString
+            cboInterval.SelectedItem = interval(1)
 
 
 
@@ -876,7 +876,7 @@ Public Class frmMain
                 DGWDiscription.Rows.Add()
                 Dim ret As String = lines(i)
                 ret = Replace(ret, vbLf, "")
-                ret = Replace(ret, Chr(13), "")
+                ret = Replace(ret, vbCr, "")
                 ' Turns the hex address back into two decimal digits, the reverse of HexAddress,
                 ' so "0C" becomes "12" and matches an item of the address column.
                 Dim add As String = Val("&h" & Mid(ret, 1, 2)).ToString("00")
@@ -948,7 +948,7 @@ Public Class frmMain
 
             BUS_Interface.ProtocolID = CLng(GetRegKey(regAdd, "ProtocolID"))
 
-            BUS_Interface.SPort.StopBits = CInt("1")
+            BUS_Interface.SPort.StopBits = IO.Ports.StopBits.One
         Catch ex As Exception
 
         End Try
@@ -1089,7 +1089,7 @@ Public Class frmMain
                 Dim ret As String = j.ToString("00") & BUS_Interface.ReadChannelDiscription(0, j)
 
                 ret = Replace(ret, vbLf, "")
-                ret = Replace(ret, Chr(13), "")
+                ret = Replace(ret, vbCr, "")
                 Dim add As String = Mid(ret, 1, 2)
                 Dim channelNam As String = Mid(ret, 3, 2)
                 Dim UnitTyp As String = Mid(ret, 5, 2)
@@ -1369,8 +1369,7 @@ Public Class frmMain
 
             BUS_Interface.ProtocolID = CLng(GetRegKey(regAdd, "ProtocolID"))
 
-            ' CInt("1") is 1, which is StopBits.One.
-            BUS_Interface.SPort.StopBits = CInt("1")
+            BUS_Interface.SPort.StopBits = IO.Ports.StopBits.One
         Catch ex As Exception
 
         End Try
@@ -1658,7 +1657,7 @@ Public Class frmMain
 
         ' Under Option Compare Text these string comparisons ignore case, so letters of either
         ' case and Backspace pass through unchanged.
-        If e.KeyChar <= "z" And e.KeyChar >= "a" Or e.KeyChar = Chr(Keys.Back) Then
+        If e.KeyChar <= "z" And e.KeyChar >= "a" Or e.KeyChar = ControlChars.Back Then
         Else
             e.KeyChar = ""
 

@@ -195,7 +195,7 @@ Public Class frmSettings
             REgkey1 = Regkey.OpenSubKey(KeyAddress)
             ' Any failure, including a missing key, yields "" instead of an exception.
             GetRegKey = REgkey1.GetValue(DataName)
-            If (GetRegKey Is Nothing) = True Then
+            If GetRegKey Is Nothing Then
                 GetRegKey = ""
             End If
             REgkey1.Close()
