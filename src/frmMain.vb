@@ -536,8 +536,6 @@ Public Class frmMain
 
         FolderBrowserDialog1.ShowDialog()
         Dim SaveLogPath As String = FolderBrowserDialog1.SelectedPath
-        Dim USCulture As System.Globalization.CultureInfo
-        USCulture = New System.Globalization.CultureInfo("en-US")
 
         Dim Fname As String = SaveLogPath
         ' A cancelled folder dialog leaves SelectedPath empty, so the file goes to the application
@@ -552,7 +550,6 @@ Public Class frmMain
 
         fOutput = My.Computer.FileSystem.OpenTextFileWriter(Fname, False)
         Try
-            Dim LastValueInLog As Integer = -1
             For i As Integer = 0 To log.Count - 1
 
                 ' Write lines to file.
@@ -594,8 +591,6 @@ Public Class frmMain
     End Sub
 
     Private Sub createCSVfileAuto(ByVal log() As String)
-        Dim USCulture As System.Globalization.CultureInfo
-        USCulture = New System.Globalization.CultureInfo("en-US")
 
         Dim logPath As String = GetRegKey(regAdd, "SaveLogsAutopath")
         If logPath = "" Or logPath = vbNullString Then
@@ -612,7 +607,6 @@ Public Class frmMain
 
 
         Try
-            Dim LastValueInLog As Integer = -1
             For i As Integer = 0 To log.Count - 1
 
                 ' Write lines to file.
@@ -714,11 +708,9 @@ Public Class frmMain
 
             If FileName IsNot Nothing Then
                 Dim file As StreamWriter
-                Dim thisLine As String
                 Try
-                    thisLine = log
                     file = New System.IO.StreamWriter(FileName, False)
-                    file.Write(thisLine)
+                    file.Write(log)
                     file.Close()
 
 
@@ -792,14 +784,13 @@ Public Class frmMain
         Dim lines As String() = Nothing
 
 
-        thisLine = fname
         'Open the file to Read from.
 
 
         Try
-            If thisLine.Length < 4 Then Exit Sub
-            txtStatus.AppendText("Reading file " & thisLine & " start" & vbCrLf)
-            file = New FileStream(thisLine, FileMode.Open, FileAccess.Read, FileShare.Read)
+            If fname.Length < 4 Then Exit Sub
+            txtStatus.AppendText("Reading file " & fname & " start" & vbCrLf)
+            file = New FileStream(fname, FileMode.Open, FileAccess.Read, FileShare.Read)
 
             objReader = New StreamReader(file)
 

@@ -38,10 +38,10 @@ Public Class MainFormTests
     <Fact>
     Sub NameField_TakesLettersAndBackspaceOnly()
         Dim form As frmMain = Started()
-        For Each key As Char In {"a"c, "Q"c, ChrW(Keys.Back), "5"c, " "c, "-"c}
+        For Each key As Char In {"a"c, "Q"c, ControlChars.Back, "5"c, " "c, "-"c}
             Dim press As New KeyPressEventArgs(key)
             Run(form, "txtName_KeyPress", press)
-            Assert.Equal(If(Char.IsLetter(key) OrElse key = ChrW(Keys.Back), key, ChrW(0)), press.KeyChar)
+            Assert.Equal(If(Char.IsLetter(key) OrElse key = ControlChars.Back, key, ChrW(0)), press.KeyChar)
         Next
     End Sub
 
