@@ -779,7 +779,7 @@ Public Class frmMain
         ''----------------------------------------CHECKING-PORT-------------------------------------
         Dim file As FileStream
         Dim objReader As StreamReader
-        Dim thisLine As String
+        Dim fileText As String
 
         Dim lines As String() = Nothing
 
@@ -802,13 +802,13 @@ Public Class frmMain
             btnSaveconfig.Enabled = True
             Exit Sub
         End Try
-        thisLine = ""
+        fileText = ""
         Dim TotalLongStr As String = ""
         Try
-            thisLine = objReader.ReadToEnd()
+            fileText = objReader.ReadToEnd()
             objReader.Close()
             ' This is only a marker check; the text can appear anywhere in the file.
-            If Not thisLine.Contains("PTNDL222 CFGFILE") Then
+            If Not fileText.Contains("PTNDL222 CFGFILE") Then
                 MsgBox("File is not in Config format.")
                 btnRead.Enabled = True
                 btnWrite.Enabled = True
@@ -816,7 +816,7 @@ Public Class frmMain
                 btnImportConfig.Enabled = True
                 Exit Sub
             End If
-            Dim PerLines() As String = Split(thisLine, vbCrLf)
+            Dim PerLines() As String = Split(fileText, vbCrLf)
 
             ' A line containing "!" anywhere is dropped whole. The rest are joined and split on
             ' ';', so a field value must not contain ';'.
@@ -1035,12 +1035,12 @@ Public Class frmMain
 
     Private Sub readingproccess()
         Try
-            Dim infoarr As String = BUS_Interface.ReadInfo(0)
-            If infoarr <> "" Or infoarr <> vbNullString Then
+            Dim info As String = BUS_Interface.ReadInfo(0)
+            If info <> "" Or info <> vbNullString Then
                 ' The name is characters 1-20 and the serial characters 21-26 of the info reply,
                 ' matching the 20- and 6-character limits of txtName and txtserial.
-                Dim Seriall As String = Mid(infoarr, 21, 6)
-                Dim Name As String = Mid(infoarr, 1, 20)
+                Dim Seriall As String = Mid(info, 21, 6)
+                Dim Name As String = Mid(info, 1, 20)
                 txtName.Text = Trim(Name)
                 txtserial.Text = Trim(Seriall)
                 txtStatus.AppendText("Read Logger Name and Serial Number." & vbCrLf)
